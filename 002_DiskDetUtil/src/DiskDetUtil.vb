@@ -412,9 +412,9 @@ Public Class DiskDetUtil
         ReDim Result(Len(inStr) / 2 - 1)
         k1 = 1
         For atrloop = 1 To Len(inStr) / 2
-            k2 = InStr("0123456789ABCDEF", Mid(inStr, k1, 1)) - 1
+            k2 = Strings.InStr("0123456789ABCDEF", Mid(inStr, k1, 1)) - 1
             k1 = k1 + 1
-            k2 = (16 * k2) + InStr("0123456789ABCDEF", Mid(inStr, k1, 1)) - 1
+            k2 = (16 * k2) + Strings.InStr("0123456789ABCDEF", Mid(inStr, k1, 1)) - 1
             k1 = k1 + 1
             Result(atrloop - 1) = CByte(k2)
         Next atrloop
