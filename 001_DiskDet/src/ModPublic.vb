@@ -352,7 +352,7 @@ Friend Module ModPublic
 
 				SetFld = Mid(LI, 1, iEq - 1)
 				SetVal = Mid(LI, iEq + 1)
-				SetVal = DetUtil.TrimQuotes(SetVal)
+				SetVal = DetUtil.TrimQuotes(SetVal).Replace(Chr(34) & Chr(34), Chr(34))
 				SetFld = LCase(DetUtil.TrimQuotes(SetFld))
 
 				Select Case LCase(SetFld)

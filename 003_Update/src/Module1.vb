@@ -1039,7 +1039,7 @@ ReadDirectRegSettings:
             ' --- If reach here, have a good line with value
             SetName = Mid$(LineVal, 1, MoneyLoc - 1)    ' Set name is to left of =
             SetValue = Mid$(LineVal, MoneyLoc + 1)      ' Value is to right
-            SetValue = DetUtil.TrimQuotes(SetValue)     ' Remove quote delim
+            SetValue = DetUtil.TrimQuotes(SetValue).Replace(Chr(34) & Chr(34), Chr(34)) ' Remove quote delim, undouble quotes
             SetName = LCase(DetUtil.TrimQuotes(SetName)) ' Also remove from name
             ' --- Now reassign the setfile values to members/sub/properties
             ' --- Works if data disrupted, all completely incorrect, etc.
@@ -1141,7 +1141,7 @@ EndWSF:
         (ByRef inSW As System.IO.StreamWriter, _
             ByVal inSet As String, ByVal inVal As String) As String
         Try
-            ' BldQuotes on both parts pairs with TrimQuotes on name and value in ReadSetFile.
+            ' BldQuotes on both parts pairs with TrimQuotes and the undoubling of quotes in ReadSetFile.
             inSW.WriteLine(DetUtil.BldQuotes(inSet, True) & _
                             "=" & _
                             DetUtil.BldQuotes(inVal, True))
