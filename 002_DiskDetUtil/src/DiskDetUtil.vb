@@ -349,23 +349,42 @@ Public Class DiskDetUtil
 
     Public Sub RtvCSVFld(ByRef ParmArea As String, _
                          ByRef outStr As String)
-        'FUNCTION   : Meant to retrieve the next CSV field from the incoming
-        '             data string. Processing is not finished: outStr is
-        '             returned empty and an exception is always raised.
+        'FUNCTION   : Retrieve the next CSV field from the incoming data
+        '             string, as AddCSVFld wrote it. The field and its comma
+        '             are taken off ParmArea, which is "" after the last field.
         'ARGUMENTS  : ParmArea = area being extracted from.
         '                        It is assumed to contain valid CSV data.
         '             outStr   = string to be returned.
         Dim CurrChar As String
+        Dim QuotePos As Integer
         outStr = ""
         Dim OurErr As String
-        OurErr = "Command not finished."
+        OurErr = ""
         If ParmArea = "" Then
         Else
             CurrChar = Mid(ParmArea, 1, 1)
             Select Case CurrChar
                 Case Chr(34)
+                    '---- The closing quote is the first one that is not doubled.
+                    QuotePos = 2
+                    Do
+                        QuotePos = InStr(QuotePos, ParmArea, Chr(34))
+                        If QuotePos = 0 Then
+                            OurErr = "Closing quote not found."
+                            Exit Do
+                        End If
+                        If Mid(ParmArea, QuotePos + 1, 1) <> Chr(34) Then
+                            outStr = Mid(ParmArea, 2, QuotePos - 2).Replace(Chr(34) & Chr(34), Chr(34))
+                            ParmArea = Mid(ParmArea, QuotePos + 1)
+                            If Mid(ParmArea, 1, 1) = "," Then ParmArea = Mid(ParmArea, 2)
+                            Exit Do
+                        End If
+                        QuotePos = QuotePos + 2
+                    Loop
                 Case ","
+                    ParmArea = Mid(ParmArea, 2)
                 Case Else
+                    Call ParseStr(ParmArea, outStr, ",")
             End Select
         End If
         If OurErr <> "" Then
