@@ -3,10 +3,14 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Test helpers: a temporary working folder, the installer's arguments, and a timer that answers
-''' the dialogs the program opens while a test runs.
+''' Test helpers: a temporary working folder with a Settings.inf, the installer's arguments, the
+''' started main window, and a timer that answers the dialogs the program opens while a test runs.
 ''' </summary>
 Friend Module TestEnv
+    ''' <summary>A legend and a pie palette other than the defaults, as the Settings window builds them.</summary>
+    Public Const CustomLegend As String = """5"",""Blue"",""2"",""GB"",""Orange"",""100"",""MB"",""Yellow"",""10"",""MB"",""Green"",""1"",""MB"",""White"",""0"",""bytes"""
+    Public Const CustomPalette As String = """Navy"",""LawnGreen"",""Blue"",""Yellow"",""Purple"",""Cyan"",""Black"",""Brown"",""Green"",""Red"""
+
     ''' <summary>Makes a new temporary folder and makes it the working folder.</summary>
     Function NewWorkDir() As String
         Dim Dir As String = Path.Combine(Path.GetTempPath(), "ddt" & Guid.NewGuid().ToString("N"))
@@ -15,15 +19,60 @@ Friend Module TestEnv
         Return Dir
     End Function
 
-    ''' <summary>Update.exe's ten arguments, with the product folder quoted as the installer passes it.</summary>
-    Function UpdArgs(ByVal UpdType As String, ByVal Dir As String, ByVal UpgradingCode As String, ByVal IsInstalledCode As String) As String()
-        Return New String() {UpdType, "2.5.0", "Disk Space Detective", "QUAVABEX", """" & Dir & "/win/""", _
+    ''' <summary>
+    ''' Makes a new working folder and writes its Settings.inf with DiskDet's own WriteSetFile, as
+    ''' the Settings window saves it; then clears what GetSettings reads back.
+    ''' </summary>
+    Function WriteSettings(ByVal TempPW As String, Optional ByVal Legend As String = CustomLegend) As String
+        Dim Dir As String = NewWorkDir()
+        SetProductRel = New DiskDetUtil.QUAVABEXVersion("2.5.0")
+        SetRootDir = Dir
+        SetMaxLargeFiles = 3
+        SetProductKey = ""
+        SetTempPW = TempPW
+        SetPiePalette = CustomPalette
+        SetLegend = Legend
+        WriteSetFile()
+        SetRootDir = Nothing : SetLegend = Nothing : SetPiePalette = Nothing : SetTempPW = Nothing
+        ImgArr = Nothing : PiePalette = Nothing : strPiePalette = Nothing
+        Return Dir
+    End Function
+
+    ''' <summary>
+    ''' Starts the main window as the program does, on a Settings.inf that WriteSettings wrote,
+    ''' answering the message boxes of the licence check, whose texts land in Boxes.
+    ''' </summary>
+    Function StartMain(ByVal TempPW As String, Optional ByRef Boxes As List(Of String) = Nothing) As Form1
+        WriteSettings(TempPW)
+        Dim Frm As New Form1
+        Using Answer As New DialogAnswerer
+            Frm.Show()
+            Boxes = Answer.Shown
+        End Using
+        Return Frm
+    End Function
+
+    ''' <summary>Calls a private member, as the event it handles would.</summary>
+    Function CallPrivate(ByVal Obj As Object, ByVal Name As String, ParamArray Args() As Object) As Object
+        Return Obj.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Obj, Args)
+    End Function
+
+    ''' <summary>Reads a private field.</summary>
+    Function GetPrivate(ByVal Obj As Object, ByVal Name As String) As Object
+        Return Obj.GetType().GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Obj)
+    End Function
+
+    ''' <summary>Update.exe's ten arguments, with the folders quoted as the installer passes them.</summary>
+    Function UpdArgs(ByVal UpdType As String, ByVal Dir As String, ByVal UpgradingCode As String, ByVal IsInstalledCode As String, _
+                     Optional ByVal Rel As String = "2.5.0") As String()
+        Return New String() {UpdType, Rel, "Disk Space Detective", "QUAVABEX", """" & Dir & "/win/""", _
                              """" & Dir & "/""", "x", UpgradingCode, "", IsInstalledCode}
     End Function
 
     ''' <summary>
-    ''' While it lives, closes each message box (keeping its text in Shown) and answers each file
-    ''' dialog with FileName.
+    ''' While it lives, closes each message box and other modal window (keeping the message or the
+    ''' window's text in Shown), answers each file dialog with FileName and each other common dialog
+    ''' with OK.
     ''' </summary>
     Friend Class DialogAnswerer
         Implements IDisposable
@@ -37,14 +86,19 @@ Friend Module TestEnv
 
         Private Sub Tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tmr.Tick
             For Each Frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                If Not Frm.Modal Then Continue For
+                Dim Ctl As Control() = AllControls(Frm).ToArray()
                 Select Case Frm.GetType().Name
                     Case "MessageBoxForm"
                         Shown.Add(Frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Frm))
                         Frm.Close()
                     Case "DialogForm"
-                        Dim Ctl As Control() = AllControls(Frm).ToArray()
-                        Ctl.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox)).Text = FileName
-                        Ctl.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                        Dim Name As ComboBox = Ctl.OfType(Of ComboBox).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
+                        If Name IsNot Nothing Then Name.Text = FileName
+                        Ctl.OfType(Of Button).First(Function(b) {"Save", "Open", "OK"}.Contains(b.Text)).PerformClick()
+                    Case Else
+                        Shown.Add(String.Join(vbLf, {Frm.Text}.Concat(Ctl.OfType(Of TextBox).Select(Function(t) t.Text))))
+                        Frm.Close()
                 End Select
             Next
         End Sub
