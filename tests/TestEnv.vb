@@ -70,15 +70,17 @@ Friend Module TestEnv
     End Function
 
     ''' <summary>
-    ''' While it lives, closes each message box and other modal window (keeping the message or the
-    ''' window's text in Shown), answers each file dialog with FileName and each other common dialog
-    ''' with OK.
+    ''' While it lives, closes each message box (keeping its message in Shown), answers each file
+    ''' dialog with FileName and each other common dialog with OK, and hands each other modal window
+    ''' to OnWindow, then closes it if it is still open.
     ''' </summary>
     Friend Class DialogAnswerer
         Implements IDisposable
         Public Shown As New List(Of String)
         Public FileName As String
+        Public OnWindow As Action(Of Form) = Sub(f) Shown.Add(String.Join(vbLf, {f.Text}.Concat(f.Controls.OfType(Of TextBox).Select(Function(t) t.Text))))
         Private WithEvents Tmr As New Timer With {.Interval = 50}
+        Private ReadOnly Handling As New HashSet(Of Form)
 
         Sub New()
             Tmr.Start()
@@ -86,7 +88,7 @@ Friend Module TestEnv
 
         Private Sub Tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tmr.Tick
             For Each Frm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If Not Frm.Modal Then Continue For
+                If Not Frm.Modal OrElse Not Handling.Add(Frm) Then Continue For
                 Dim Ctl As Control() = AllControls(Frm).ToArray()
                 Select Case Frm.GetType().Name
                     Case "MessageBoxForm"
@@ -97,9 +99,10 @@ Friend Module TestEnv
                         If Name IsNot Nothing Then Name.Text = FileName
                         Ctl.OfType(Of Button).First(Function(b) {"Save", "Open", "OK"}.Contains(b.Text)).PerformClick()
                     Case Else
-                        Shown.Add(String.Join(vbLf, {Frm.Text}.Concat(Ctl.OfType(Of TextBox).Select(Function(t) t.Text))))
-                        Frm.Close()
+                        OnWindow(Frm)
+                        If Frm.Visible Then Frm.Close()
                 End Select
+                If Frm.GetType().Name <> "MessageBoxForm" Then Handling.Remove(Frm)
             Next
         End Sub
 
