@@ -143,5 +143,8 @@ Public Class UtilTests
         Dim Ver As New DiskDetUtil.QUAVABEXVersion("2.5.34")
         Assert.Equal("02050034", Ver.Block8)
         Assert.Equal("2.5.0034", Ver.DotDec)
+        Assert.Equal("2.5.0034", String.Format("{0}", Ver))
+        Dim NoBuild As New DiskDetUtil.QUAVABEXVersion("2.5")
+        Assert.Equal({"02050000", "2.5.0000"}, {NoBuild.Block8, NoBuild.DotDec})
     End Sub
 End Class

@@ -7,12 +7,15 @@ Public Class QUAVABEXVersion
     Const zz As String = "000000000000000000000000000000000000"
 
     ''' <summary>
-    ''' A string that System.Version cannot parse leaves prpVer unset.
+    ''' A string that System.Version cannot parse is passed on to the caller, and a missing build
+    ''' part counts as 0, so "2.5" is "2.5.0".
     ''' </summary>
     Sub New(ByVal inVer As String)
         Try : prpVer = New System.Version(inVer)
-        Catch ex As Exception 'ignore any exceptions and keep going
+        Catch ex As Exception 'the caller keeps the version it had
+            Throw
         End Try
+        If prpVer.Build < 0 Then prpVer = New System.Version(prpVer.Major, prpVer.Minor, 0)
     End Sub
 
     ''' <summary>
@@ -48,11 +51,9 @@ Public Class QUAVABEXVersion
         End Get
     End Property
 
-    Public ReadOnly Property ToString() As Object
-        Get
-            Return prpVer.Major & "." & prpVer.Minor & "." & rr(prpVer.Build, 4)
-        End Get
-    End Property
+    Public Overrides Function ToString() As String
+        Return prpVer.Major & "." & prpVer.Minor & "." & rr(prpVer.Build, 4)
+    End Function
 
     ''' <summary>
     ''' Left-pads with zeros to inLen characters, and longer values lose their leading digits, so
