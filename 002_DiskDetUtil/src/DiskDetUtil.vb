@@ -193,6 +193,7 @@ Public Class DiskDetUtil
             .Select(0, 0)
         End With
         tAbout.ShowDialog()
+        tAbout.Dispose()
     End Sub
 
 
@@ -561,8 +562,11 @@ GetColorDefault:
         '------- build a 16x16 image using the inColor
         Dim bmp As New Bitmap(16, 16)
         Dim g As Graphics = Graphics.FromImage(bmp)
-        g.DrawRectangle(New Pen(Color.Black), 1, 1, 14, 14)
-        g.FillRectangle(New SolidBrush(GetColor(inColor)), 2, 2, 13, 13)
+        Dim BoxPen As New Pen(Color.Black)
+        Dim FillBrush As New SolidBrush(GetColor(inColor))
+        g.DrawRectangle(BoxPen, 1, 1, 14, 14)
+        g.FillRectangle(FillBrush, 2, 2, 13, 13)
+        BoxPen.Dispose() : FillBrush.Dispose() : g.Dispose()
         Return bmp
     End Function
 
@@ -682,6 +686,7 @@ GetColorDefault:
             ErrMsg = "Error converting from Base64:" & ex.Message
             GoTo DoneReading
         End Try
+        If WorkByte.Length > EncrBuf.Length Then ReDim EncrBuf(WorkByte.Length - 1)
         Array.Copy(WorkByte, 0, EncrBuf, 0, WorkByte.Length)
         EncrLen = WorkByte.Length
         Rslt = DecrBlock(EncrBuf, EncrLen, DecrBuf, DecrLen, DiskRM, DiskKey, DiskIV)
@@ -707,6 +712,7 @@ DoneReading:
         Dim WorkByte() As Byte
         Dim Rslt As Integer
         WorkByte = System.Text.ASCIIEncoding.ASCII.GetBytes(inVal)
+        If WorkByte.Length > DecrBuf.Length Then ReDim DecrBuf(WorkByte.Length - 1)
         Array.Copy(WorkByte, 0, DecrBuf, 0, WorkByte.Length)
         DecrLen = WorkByte.Length
         Rslt = EncrBlock(DecrBuf, DecrLen, EncrBuf, EncrLen, DiskRM, DiskKey, DiskIV)
@@ -785,8 +791,10 @@ DoneWriting:
         Catch ex As Exception
             Rslt = -10
             Me.EMsg = ex.Message
+            If Not TrCr Is Nothing Then TrCr.Dispose()
             Return (Rslt)
         End Try
+        If WorkByte.Length > outBuff.Length Then ReDim outBuff(WorkByte.Length - 1)
         Array.Copy(WorkByte, 0, outBuff, 0, WorkByte.Length)
         outLen = WorkByte.Length
 
