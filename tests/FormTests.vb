@@ -67,7 +67,7 @@ Public Class FormTests
         Assert.StartsWith("Error opening file:", GetSettings())
         File.WriteAllLines("Settings.inf", {"""RootDir""=""/data""", "", "MaxLargeFiles", """MaxLargeFiles""=""7"""})
         SetMaxLargeFiles = 0
-        Assert.Equal("", GetSettings())
+        Assert.Equal("Line must be in the format Setting=value", GetSettings())
         Assert.Equal("/data", SetRootDir)
         Assert.Equal(0, SetMaxLargeFiles)
     End Sub

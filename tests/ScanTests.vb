@@ -50,6 +50,8 @@ Public Class ScanTests
         Assert.True(Frm.btnLargeFiles.Enabled)
         Assert.Equal("0", Frm.lblSkipDir.Text)
         Assert.False(Frm.btnShowSkipped.Enabled)
+        Assert.NotEqual("", BldTree("", Frm.TV1))
+        Assert.False(BldActive)
         Frm.Close()
     End Sub
 

@@ -391,7 +391,7 @@ Public Class Form1
         '-------------------
         'Verify that there is data to work with
         '-------------------
-        If NumChartEnt < 1 Then Exit Sub  'Exit if no data
+        If NumChartEnt < 1 Then GoTo DrawDone  'Exit if no data
         EntHt = TFH.Height
         LegWidth = 189  'The label text to the right of the pic
         '--------------------------------------
@@ -400,7 +400,7 @@ Public Class Form1
         '--------------------------------------
         BotPos = 3 + EntHt + 3
         TotHt = BotPos + 30 + 3
-        If pbChartPie.Height < TotHt Or pbChartPie.Width < LegWidth Then Exit Sub  'Not large enough to draw something
+        If pbChartPie.Height < TotHt Or pbChartPie.Width < LegWidth Then GoTo DrawDone  'Not large enough to draw something
 
         '--------------------
         'Determine the pie size.  Make the pie and text the same height.  Note text is smaller so the pie
@@ -451,6 +451,7 @@ Public Class Form1
                                          LegWidth, TextFont.Height)
                 BoxColor = New Pen(PiePalette(I))
                 e.Graphics.DrawRectangle(BoxColor, BoxRectI)
+                BoxColor.Dispose()
                 e.Graphics.FillRectangle(PiePalette(I), BoxRectI)
                 DrawBox(" - " & ChartLbl, TFH, LineRect, "", e)
 
@@ -465,6 +466,8 @@ Public Class Form1
             If XD > 360 Then Exit For
         Next I
 
+DrawDone:
+        Pen0.Dispose() : TextFont.Dispose() : TFH.Dispose()
     End Sub
 
 
@@ -881,6 +884,7 @@ Cleanup:
                     Case -1  'Not found.  We have a new root node
                         ReDim NdStk(0)  'Add to the stack
                         NdStk(0).Node = Node
+                        NdStk(0).FullDir = NI.Name  'add to table
                         TV1.Nodes.Add(Node)  'Adding as a new root node
                     Case Else
                         'Parent found.  Add this node to the end of the parent level.
@@ -1003,7 +1007,7 @@ Cleanup:
         Catch ex As System.Exception
             Beep()
             SBP1.Text = ex.Message
-            Exit Sub
+            GoTo Cleanup
         End Try
 
         '--------------
@@ -1021,7 +1025,7 @@ Cleanup:
         Catch ex As System.Exception
             Beep()
             SBP1.Text = ex.Message
-            Exit Sub
+            GoTo Cleanup
         End Try
 
         '-------------------
@@ -1032,7 +1036,7 @@ Cleanup:
         Catch ex As System.Exception
             Beep()
             SBP1.Text = ex.Message
-            Exit Sub
+            GoTo Cleanup
         End Try
 
         '-------------------
@@ -1043,7 +1047,7 @@ Cleanup:
         Catch ex As System.Exception
             Beep()
             SBP1.Text = ex.Message
-            Exit Sub
+            GoTo Cleanup
         End Try
 
         'Save the final "E" entry at the end of table
@@ -1054,7 +1058,7 @@ Cleanup:
         Catch ex As System.Exception
             Beep()
             SBP1.Text = ex.Message
-            Exit Sub
+            GoTo Cleanup
         End Try
 
         '-----------------------------------------
@@ -1066,7 +1070,7 @@ Cleanup:
         Catch ex As System.Exception
             Beep()
             SBP1.Text = ex.Message
-            Exit Sub
+            GoTo Cleanup
         End Try
         If Not LargeFileArr Is Nothing Then
             For K = LBound(LargeFileArr) To UBound(LargeFileArr)
@@ -1080,7 +1084,7 @@ Cleanup:
                 Catch ex As System.Exception
                     Beep()
                     SBP1.Text = ex.Message
-                    Exit Sub
+                    GoTo Cleanup
                 End Try
             Next K
         End If
@@ -1091,7 +1095,7 @@ Cleanup:
         Catch ex As System.Exception
             Beep()
             SBP1.Text = ex.Message
-            Exit Sub
+            GoTo Cleanup
         End Try
 
         '-----------------------
@@ -1104,9 +1108,10 @@ Cleanup:
         Catch ex As System.Exception
             Beep()
             SBP1.Text = ex.Message
-            Exit Sub
+            GoTo Cleanup
         End Try
 
+Cleanup:
         '-----------------------
         'cleanup
         '-----------------------

@@ -57,10 +57,11 @@ Friend Module ModPublic
 		frmSkipped.txtSkipped.Text = ""
 		frmForm1.lblSkipDir.Text = 0
 		frmForm1.lblSkipFile.Text = 0
-		DI = New DirectoryInfo(inPath)
 		Try
+			DI = New DirectoryInfo(inPath)
 			Dim DirName As String = DI.FullName
 		Catch e As Exception
+			BldActive = False
 			Return e.Message
 		End Try
 		NewNode = New TreeNode
@@ -130,8 +131,8 @@ Friend Module ModPublic
 					NodeVals.SubDirSize += CurNodeVals.SubTotSize
 					SubSize(iSN) = CurNodeVals.SubTotSize
 					iSN += 1
-					NodeVals.SubSkipDirs += CurNodeVals.NumSubDirs
-					NodeVals.SubSkipFiles += CurNodeVals.NumSubDirs
+					NodeVals.SubSkipDirs += CurNodeVals.NumSkipDirs + CurNodeVals.SubSkipDirs
+					NodeVals.SubSkipFiles += CurNodeVals.NumSkipFiles + CurNodeVals.SubSkipFiles
 				Next
 			Catch e As Exception
 				NodeVals.SizeErr = True
@@ -275,9 +276,12 @@ Friend Module ModPublic
 		Bmp = New Bitmap(16, 16)
 		G = Graphics.FromImage(Bmp)
 		MyFont = New Font("Times New Roman", 10, FontStyle.Bold)
-		G.DrawRectangle(New Pen(Color.Black), 1, 1, 14, 14)
-		G.FillRectangle(New SolidBrush(DetUtil.GetColor("Gold")), 2, 2, 13, 13)
+		Dim BoxPen As New Pen(Color.Black)
+		Dim FillBrush As New SolidBrush(DetUtil.GetColor("Gold"))
+		G.DrawRectangle(BoxPen, 1, 1, 14, 14)
+		G.FillRectangle(FillBrush, 2, 2, 13, 13)
 		G.DrawString("?", MyFont, Brushes.Black, 3, 1)
+		BoxPen.Dispose() : FillBrush.Dispose() : MyFont.Dispose() : G.Dispose()
 		ImgList.Images.Add(Bmp)
 		ImgSizeErrOff = ImgList.Images.Count - 1
 	End Sub
@@ -306,8 +310,8 @@ Friend Module ModPublic
 		Return 0
 	End Function
 	''' <summary>
-	''' Defaults are applied only when the file opened. If it cannot be opened, the error is
-	''' returned and nothing is defaulted.
+	''' Defaults are applied only when the file was read. If it cannot be opened, or a line is not
+	''' Setting=value, the error is returned and nothing is defaulted.
 	''' </summary>
 	Public Function GetSettings() As String
 		Dim DD As String
@@ -387,7 +391,7 @@ Friend Module ModPublic
 			ip.Close()
 		Catch e As Exception
 		End Try
-		Return Nothing
+		Return dd
 	End Function
 	''' <summary>
 	''' All-or-nothing: an unparsable color, or fewer colors than DftPiePalette, leaves both
