@@ -7,12 +7,12 @@ Public Class QUAVABEXVersion
     Const zz As String = "000000000000000000000000000000000000"
 
     ''' <summary>
-    ''' A string that System.Version cannot parse is passed on to the caller, and a missing build
+    ''' A string that System.Version cannot parse throws to the caller, and a missing build
     ''' part counts as 0, so "2.5" is "2.5.0".
     ''' </summary>
     Sub New(ByVal inVer As String)
         Try : prpVer = New System.Version(inVer)
-        Catch ex As Exception 'the caller keeps the version it had
+        Catch ex As Exception 'passed on, so a caller's Try keeps the version it had
             Throw
         End Try
         If prpVer.Build < 0 Then prpVer = New System.Version(prpVer.Major, prpVer.Minor, 0)
