@@ -318,10 +318,10 @@ Public Class DiskDetUtil
         '             inVal    = string to be converted and added, if
         '                        needed.
         '             ForceAdd = add the quotes, even if not needed
-        Dim C_ As String
+        Dim Comma As String
         Dim CommaFnd As Boolean
-        Dim DubQ_ As String
-        Dim MoreQ_ As String
+        Dim Quote As String
+        Dim QuotedPart As String
         Dim TWork As String
         Dim DblQuote As Boolean
 
@@ -336,16 +336,16 @@ Public Class DiskDetUtil
             End If
             DblQuote = True
             Call ParseStr(inVal, TWork, Chr(34))
-            MoreQ_ = MoreQ_ & TWork & Chr(34) & Chr(34)
+            QuotedPart = QuotedPart & TWork & Chr(34) & Chr(34)
         Loop
 
         If CommaFnd Or DblQuote Or ForceAdd Then
-            DubQ_ = Chr(34)
+            Quote = Chr(34)
         End If
         If RTrim(oa) <> "" Then
-            C_ = ","
+            Comma = ","
         End If
-        oa = RTrim(oa) & C_ & DubQ_ & MoreQ_ & inVal & DubQ_
+        oa = RTrim(oa) & Comma & Quote & QuotedPart & inVal & Quote
     End Sub
 
     Public Sub RtvCSVFld(ByRef ParmArea As String, _
@@ -396,7 +396,6 @@ Public Class DiskDetUtil
     Public Function CellToStr(ByVal inString As String) As String
         'Routine to convert a string from Base64 format to a normal string
         Dim Work_Str As String
-        Dim cProv As String
         Dim Bytes() As Byte
         Work_Str = Trim(inString)
         If Work_Str = "" Then
@@ -413,31 +412,29 @@ Public Class DiskDetUtil
         Catch ex As Exception
             Throw ex
         End Try
-        cProv = System.Text.ASCIIEncoding.ASCII.GetString(Bytes)
-        Return cProv
+        Return System.Text.ASCIIEncoding.ASCII.GetString(Bytes)
     End Function
 
     Public Function StrToCell(ByVal inString As String) As String
         'Routine to convert a sstring to Base64 format, then enclose in quotes for CSV
         Dim Bytes() As Byte = System.Text.ASCIIEncoding.ASCII.GetBytes(inString)
-        Dim cProv As String = "" & Chr(34) & Convert.ToBase64String(Bytes) & Chr(34) & ""
-        Return cProv
+        Return Chr(34) & Convert.ToBase64String(Bytes) & Chr(34)
     End Function
 
     Public Function FromHex(ByVal inStr As String) As Byte()
-        Dim atrloop As Integer
-        Dim k1 As Integer
-        Dim k2 As Integer
+        Dim ByteLoop As Integer
+        Dim CharPos As Integer
+        Dim ByteVal As Integer
         Dim Result() As Byte
         ReDim Result(Len(inStr) / 2 - 1)
-        k1 = 1
-        For atrloop = 1 To Len(inStr) / 2
-            k2 = Strings.InStr("0123456789ABCDEF", Mid(inStr, k1, 1)) - 1
-            k1 = k1 + 1
-            k2 = (16 * k2) + Strings.InStr("0123456789ABCDEF", Mid(inStr, k1, 1)) - 1
-            k1 = k1 + 1
-            Result(atrloop - 1) = CByte(k2)
-        Next atrloop
+        CharPos = 1
+        For ByteLoop = 1 To Len(inStr) / 2
+            ByteVal = Strings.InStr("0123456789ABCDEF", Mid(inStr, CharPos, 1)) - 1
+            CharPos = CharPos + 1
+            ByteVal = (16 * ByteVal) + Strings.InStr("0123456789ABCDEF", Mid(inStr, CharPos, 1)) - 1
+            CharPos = CharPos + 1
+            Result(ByteLoop - 1) = CByte(ByteVal)
+        Next ByteLoop
         FromHex = Result
     End Function
 
@@ -535,7 +532,6 @@ EditColorCheckKnown:
                     GoTo GetColorCheckKnown
                 End If
             Next TLoop
-            Dim TInt As Long = Convert.ToInt64(Mid(inColor, 3), 16)
             Dim HexColor As Color = Color.FromArgb(255, _
                                                    CInt(Convert.ToInt64(Mid(inColor, 3, 2), 16)), _
                                                    CInt(Convert.ToInt64(Mid(inColor, 5, 2), 16)), _
@@ -585,54 +581,53 @@ GetColorDefault:
         Dim ErrMsg As String
         Dim ItemCnt As Integer
         Dim ItemLoop As Integer
-        Dim TWorkY As String
-        Dim TWorkM As String
-        Dim TWorkD As String
+        Dim TWorkColor As String
+        Dim TWorkNum As String
+        Dim TWorkMult As String
         Dim WorkLegend() As LegImgRec
         ReDim WorkLegend(4)
         Dim TInVal As String = inSet
         If TInVal = "" Then
             Return Nothing
         End If
-        Call ParseStr(TInVal, TWorkY, ",")
-        TWorkY = TrimQuotes(TWorkY)
-        ErrMsg = CheckDigits(TWorkY)
+        Call ParseStr(TInVal, TWorkNum, ",")
+        TWorkNum = TrimQuotes(TWorkNum)
+        ErrMsg = CheckDigits(TWorkNum)
         If ErrMsg <> "" Then
             Return Nothing
         End If
-        ItemCnt = CInt(TWorkY)
+        ItemCnt = CInt(TWorkNum)
         If ItemCnt <> WorkLegend.Length Then
             Return Nothing
         End If
         For ItemLoop = 0 To ItemCnt - 1
-            Call ParseStr(TInVal, TWorkY, ",")
-            Call ParseStr(TInVal, TWorkM, ",")
-            Call ParseStr(TInVal, TWorkD, ",")
-            TWorkY = TrimQuotes(TWorkY)
-            TWorkM = TrimQuotes(TWorkM)
-            TWorkD = TrimQuotes(TWorkD)
-            ErrMsg = EditColor(TWorkY)
+            Call ParseStr(TInVal, TWorkColor, ",")
+            Call ParseStr(TInVal, TWorkNum, ",")
+            Call ParseStr(TInVal, TWorkMult, ",")
+            TWorkColor = TrimQuotes(TWorkColor)
+            TWorkNum = TrimQuotes(TWorkNum)
+            TWorkMult = TrimQuotes(TWorkMult)
+            ErrMsg = EditColor(TWorkColor)
             If ErrMsg <> "" Then
                 Return (Nothing)
             End If
-            ErrMsg = CheckDigits(TWorkM)
+            ErrMsg = CheckDigits(TWorkNum)
             If ErrMsg <> "" Then
                 Return (Nothing)
             End If
-            ErrMsg = LCase(TWorkD)
-            Select Case LCase(TWorkD)
+            Select Case LCase(TWorkMult)
                 Case "bytes"
-                    TWorkD = LCase(TWorkD)
+                    TWorkMult = LCase(TWorkMult)
                 Case "kb", "mb", "gb"
-                    TWorkD = UCase(TWorkD)
+                    TWorkMult = UCase(TWorkMult)
                 Case "tb"
-                    TWorkD = UCase(TWorkD)
+                    TWorkMult = UCase(TWorkMult)
                 Case Else
                     Return (Nothing)
             End Select
-            WorkLegend(ItemLoop).ColorName = TWorkY
-            WorkLegend(ItemLoop).SizeNum = CInt(TWorkM)
-            WorkLegend(ItemLoop).SizeMult = TWorkD
+            WorkLegend(ItemLoop).ColorName = TWorkColor
+            WorkLegend(ItemLoop).SizeNum = CInt(TWorkNum)
+            WorkLegend(ItemLoop).SizeMult = TWorkMult
         Next ItemLoop
         Return WorkLegend
     End Function

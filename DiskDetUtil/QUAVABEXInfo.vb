@@ -2,9 +2,9 @@ Public Class QUAVABEXVersion
     Private prpVer As System.Version
 
     ''' <summary>
-    ''' Zero pool that rr pads from, so inLen must not exceed its 36 characters.
+    ''' Zero pool that ZeroPad pads from, so inLen must not exceed its 36 characters.
     ''' </summary>
-    Const zz As String = "000000000000000000000000000000000000"
+    Const Zeros As String = "000000000000000000000000000000000000"
 
     ''' <summary>
     ''' A string that System.Version cannot parse throws to the caller, and a missing build
@@ -23,7 +23,7 @@ Public Class QUAVABEXVersion
     ''' </summary>
     Public ReadOnly Property Block8() As String
         Get
-            Return rr(prpVer.Major, 2) + rr(prpVer.Minor, 2) + rr(prpVer.Build, 4)
+            Return ZeroPad(prpVer.Major, 2) + ZeroPad(prpVer.Minor, 2) + ZeroPad(prpVer.Build, 4)
         End Get
     End Property
 
@@ -47,20 +47,20 @@ Public Class QUAVABEXVersion
 
     Public ReadOnly Property DotDec() As Object
         Get
-            Return prpVer.Major & "." & prpVer.Minor & "." & rr(prpVer.Build, 4)
+            Return prpVer.Major & "." & prpVer.Minor & "." & ZeroPad(prpVer.Build, 4)
         End Get
     End Property
 
     Public Overrides Function ToString() As String
-        Return prpVer.Major & "." & prpVer.Minor & "." & rr(prpVer.Build, 4)
+        Return prpVer.Major & "." & prpVer.Minor & "." & ZeroPad(prpVer.Build, 4)
     End Function
 
     ''' <summary>
     ''' Left-pads with zeros to inLen characters, and longer values lose their leading digits, so
-    ''' rr(12345, 4) gives "2345".
+    ''' ZeroPad(12345, 4) gives "2345".
     ''' </summary>
-    Private Function rr(ByVal inVal As Integer, ByVal inLen As Integer) As String
-        Return Right(zz & inVal, inLen)
+    Private Function ZeroPad(ByVal inVal As Integer, ByVal inLen As Integer) As String
+        Return Right(Zeros & inVal, inLen)
     End Function
 
 End Class
