@@ -237,7 +237,6 @@ Public Class Form1
         Dim ChildColl As TreeNodeCollection
         Dim I As Integer
         Dim LabelParent As String
-        Dim NCount As Integer
 
         '------------------------ 
         'Don't show a chart if the selected node is being built.
@@ -245,7 +244,6 @@ Public Class Form1
         '------------------------
         pbChartPie.Visible = False
         If BldActive Then Exit Sub
-        NCount = TV1.SelectedNode.GetNodeCount(True)
         SelNode = TV1.SelectedNode
         If SelNode.Tag Is Nothing Then Exit Sub
         NI = CType(SelNode.Tag, NodeData)
@@ -347,11 +345,11 @@ Public Class Form1
         CnlPend = True
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkLegend.LinkClicked
+    Private Sub lnkLegend_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkLegend.LinkClicked
         frmLegend.ShowDialog()
     End Sub
 
-    Private Sub pbChart1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pbChartPie.Paint
+    Private Sub pbChartPie_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pbChartPie.Paint
         If DrawChart Then DrawGraph(e)
     End Sub
 
@@ -529,7 +527,6 @@ DrawDone:
         Dim OkOpn As Boolean
 
         With OpenDlg
-            .CheckPathExists = True
             .CheckPathExists = True
             .DefaultExt = "inf"
             .Filter = "inf files (*.inf)|*.inf|All files (*.*)|*.*"
@@ -727,7 +724,6 @@ Cleanup:
         Dim Commands As String
         Dim K As Integer
         Dim Chk As String
-        Dim OldFullDir As String
         Dim NdStk() As NodeStackRec
 
         Do While 1 = 1
@@ -763,8 +759,6 @@ Cleanup:
             If NodeDir = "" Or (NodeFN = "" And Not NdStk Is Nothing) Or NodeStr = "" Then
                 Return "Line " & LineNum & ", Values cannot be blank."
             End If
-
-            OldFullDir = BldDirName(NodeFN, LCase(Trim(NodeDir)))
 
             '---------------------
             ' Get all the fields
@@ -1128,22 +1122,14 @@ Cleanup:
     Private Sub SaveNode(ByVal inNode As TreeNode, ByVal inParent As TreeNode, ByRef swSes As StreamWriter, _
                 ByVal inPrefix As String)
         Dim NI As NodeData
-        Dim PI As NodeData
         Dim CoNode As TreeNode
         Dim RsNode As String
-        Dim RsPrefix As String
 
         '-----------------------------------
         'Format is "type,name,parent-name,data"
         'data= "Name=xx, NumFiles=xx, NumSubDirs=xx, SubFileSize=xx, SubDirSize=xx, SubTotSize=xx, NumSkipFiles=xx,NumSkipDirs=xx,SubSkipFiles=xx,SubSkipDirs=xx, SizeErr-xx"
         '-----------------------------------
         NI = CType(inNode.Tag, NodeData)
-        If inParent Is Nothing Then
-            RsPrefix = ""
-        Else
-            PI = CType(inParent.Tag, NodeData)
-            RsPrefix = PI.Name
-        End If
         RsNode = ""
         DetUtil.AddFld(RsNode, "T", 4)
         DetUtil.AddFld(RsNode, NI.Name, 4)

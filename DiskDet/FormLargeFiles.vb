@@ -122,16 +122,13 @@ Public Class FormLargeFiles
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
             Dim result As Integer
-            Dim aaa As Integer
             Select Case col
                 Case 0, 1
-                    aaa = String.Compare(DirectCast(x, ListViewItem).SubItems(col).Text, DirectCast(y, ListViewItem).SubItems(col).Text)
-                    result = aaa * frmLargeFiles.HoldMult
+                    result = String.Compare(DirectCast(x, ListViewItem).SubItems(col).Text, DirectCast(y, ListViewItem).SubItems(col).Text) * frmLargeFiles.HoldMult
                 Case 2
                     ' Sizes compare as numbers, so 9 sorts below 1,000. The size text must stay
                     ' readable by CDec.
-                    aaa = Decimal.Compare(CDec(DirectCast(x, ListViewItem).SubItems(col).Text), CDec(DirectCast(y, ListViewItem).SubItems(col).Text))
-                    result = aaa * frmLargeFiles.HoldMult
+                    result = Decimal.Compare(CDec(DirectCast(x, ListViewItem).SubItems(col).Text), CDec(DirectCast(y, ListViewItem).SubItems(col).Text)) * frmLargeFiles.HoldMult
             End Select
             Return result
         End Function

@@ -262,17 +262,14 @@ Public Class FormSets
     End Sub
 
     Private Sub btnSelColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelColor.Click
-        Dim ugliness As New Color
         Dim cc As ColorConverter
-        Dim tuglyColor As Color
 
         lblMsg.Text = ""
 
         Try
             cc = New ColorConverter
             ' Text that cannot be parsed as a colour starts the dialog on black.
-            tuglyColor = CType(cc.ConvertFromString(txtColor.Text), Color)
-            CD1.Color = tuglyColor
+            CD1.Color = CType(cc.ConvertFromString(txtColor.Text), Color)
         Catch ex As Exception
             CD1.Color = Drawing.Color.Black
         End Try
@@ -381,9 +378,6 @@ Public Class FormSets
     End Sub
 
     Private Sub ChangeLvl()
-        Dim lblL As Label
-        Dim pbL As PictureBox
-
         tImgArr(CurrLvl).SizeNum = txtNum.Text
         If optTB.Checked = True Then tImgArr(CurrLvl).SizeMult = "TB"
         If optGB.Checked = True Then tImgArr(CurrLvl).SizeMult = "GB"
@@ -395,53 +389,27 @@ Public Class FormSets
         ' below.
         tImgList.Images(CurrLvl) = DetUtil.BldImage(txtColor.Text)
 
-        lblL = lblL01
-        pbL = pbL01
-        SetLvlImage(lblL, pbL, tImgList, tImgArr, 0)
-        pbL01 = pbL
-        lblL01 = lblL
-
-        lblL = lblL02
-        pbL = pbL02
-        SetLvlImage(lblL, pbL, tImgList, tImgArr, 1)
-        pbL02 = pbL
-        lblL02 = lblL
-
-        lblL = lblL03
-        pbL = pbL03
-        SetLvlImage(lblL, pbL, tImgList, tImgArr, 2)
-        pbL03 = pbL
-        lblL03 = lblL
-
-        lblL = lblL04
-        pbL = pbL04
-        SetLvlImage(lblL, pbL, tImgList, tImgArr, 3)
-        pbL04 = pbL
-        lblL04 = lblL
-
-        lblL = lblL05
-        pbL = pbL05
-        SetLvlImage(lblL, pbL, tImgList, tImgArr, 4)
-        pbL05 = pbL
-        lblL05 = lblL
+        SetLvlImage(lblL01, pbL01, tImgList, tImgArr, 0)
+        SetLvlImage(lblL02, pbL02, tImgList, tImgArr, 1)
+        SetLvlImage(lblL03, pbL03, tImgList, tImgArr, 2)
+        SetLvlImage(lblL04, pbL04, tImgList, tImgArr, 3)
+        SetLvlImage(lblL05, pbL05, tImgList, tImgArr, 4)
     End Sub
 
     Private Sub ChangePie()
-        Dim pbP As PictureBox
-
         tPieArr(CurrLvl) = txtColor.Text
         ' CurrLvl 0-9 maps to pbP01-pbP10. Any other value changes the array but no box.
         Select Case CurrLvl
-            Case 0 : pbP = pbP01 : Call SetPieImage(pbP, txtColor.Text) : pbP01 = pbP
-            Case 1 : pbP = pbP02 : Call SetPieImage(pbP, txtColor.Text) : pbP02 = pbP
-            Case 2 : pbP = pbP03 : Call SetPieImage(pbP, txtColor.Text) : pbP03 = pbP
-            Case 3 : pbP = pbP04 : Call SetPieImage(pbP, txtColor.Text) : pbP04 = pbP
-            Case 4 : pbP = pbP05 : Call SetPieImage(pbP, txtColor.Text) : pbP05 = pbP
-            Case 5 : pbP = pbP06 : Call SetPieImage(pbP, txtColor.Text) : pbP06 = pbP
-            Case 6 : pbP = pbP07 : Call SetPieImage(pbP, txtColor.Text) : pbP07 = pbP
-            Case 7 : pbP = pbP08 : Call SetPieImage(pbP, txtColor.Text) : pbP08 = pbP
-            Case 8 : pbP = pbP09 : Call SetPieImage(pbP, txtColor.Text) : pbP09 = pbP
-            Case 9 : pbP = pbP10 : Call SetPieImage(pbP, txtColor.Text) : pbP10 = pbP
+            Case 0 : Call SetPieImage(pbP01, txtColor.Text)
+            Case 1 : Call SetPieImage(pbP02, txtColor.Text)
+            Case 2 : Call SetPieImage(pbP03, txtColor.Text)
+            Case 3 : Call SetPieImage(pbP04, txtColor.Text)
+            Case 4 : Call SetPieImage(pbP05, txtColor.Text)
+            Case 5 : Call SetPieImage(pbP06, txtColor.Text)
+            Case 6 : Call SetPieImage(pbP07, txtColor.Text)
+            Case 7 : Call SetPieImage(pbP08, txtColor.Text)
+            Case 8 : Call SetPieImage(pbP09, txtColor.Text)
+            Case 9 : Call SetPieImage(pbP10, txtColor.Text)
         End Select
         frmForm1.pbChartPie.Invalidate()
     End Sub
@@ -538,7 +506,6 @@ Public Class FormSets
 
     Private Function EditLegendPie() As String
         Dim errmsg As String
-        Dim CheckColor As KnownColorRec
 
         If CurrType = "L" Then
             errmsg = EditSize()

@@ -59,12 +59,10 @@ Friend Module ModPublic
 		frmForm1.lblSkipFile.Text = 0
 		Try
 			DI = New DirectoryInfo(inPath)
-			Dim DirName As String = DI.FullName
 		Catch e As Exception
 			BldActive = False
 			Return e.Message
 		End Try
-		NewNode = New TreeNode
 		NewNode = ProcessSubDir(DI)
 		If CnlPend Then
 			BldActive = False
@@ -804,10 +802,6 @@ ErrOut:
 		Dim FileName As String
 		Dim DirName As String
 		Dim Size As Int64
-	End Structure
-	Public Structure KnownColorRec
-		Dim Name As String
-		Dim Image As System.Drawing.Image
 	End Structure
 	Public Structure PWRec
 		Dim PWOK As Boolean

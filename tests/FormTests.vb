@@ -183,12 +183,12 @@ Public Class FormTests
                                   Texts.AddRange({Leg.lblL01.Text, Leg.lblL02.Text, Leg.lblL03.Text, Leg.lblL04.Text, Leg.lblL05.Text})
                                   Assert.NotNull(Leg.pbErr.Image)
                               End Sub
-            CallPrivate(Frm, "LinkLabel1_LinkClicked", Nothing, Nothing)
+            CallPrivate(Frm, "lnkLegend_LinkClicked", Nothing, Nothing)
             Assert.Equal({"> 2 GB", "> 100 MB", "> 10 MB", "> 1 MB", "> 0 bytes"}, Texts)
             ImgArr(0).SizeNum = 3
             BldImageList()
             Texts.Clear()
-            CallPrivate(Frm, "LinkLabel1_LinkClicked", Nothing, Nothing)
+            CallPrivate(Frm, "lnkLegend_LinkClicked", Nothing, Nothing)
             Assert.Equal("> 3 GB", Texts(0))
         End Using
         Frm.Close()
