@@ -440,18 +440,17 @@ ReadDirectRegSettings:
     '   Called from:  InspectInst, ProdInstRepair
     ' ------------------------------------------------------------------------
     Private Function InspectSetLegend(ByVal inLegend As String) As String
-        ' The local InStr hides the VB InStr function within this procedure.
-        Dim InStr As String                                 ' Working string
+        Dim WorkStr As String                               ' Working string
         Dim ErrMsg As String                                ' Error description
         Dim strX As String                                  ' Temp work var
         Dim X As Int32                                      ' Index into image
         Dim NumRows As Int32                                ' Number of rows in array
-        InStr = inLegend                                    ' InStr is a work value
+        WorkStr = inLegend                                  ' WorkStr is a work value
         '   Get the number of rows
         Try
             ' Expected layout: the row count, then colour, size number and multiplier for each
             ' row, e.g. 2,Red,10,MB,Blue,1,GB. This is the layout BldDftSetLegend writes.
-            DetUtil.ParseStr(InStr, strX, ",")              ' Dissect first field
+            DetUtil.ParseStr(WorkStr, strX, ",")            ' Dissect first field
             strX = DetUtil.TrimQuotes(strX)                 ' Chop quotes (if any)
             ErrMsg = DetUtil.CheckDigits(strX)              ' Catch error
             If ErrMsg <> "" Then                            ' Is error, str set num rows
@@ -472,7 +471,7 @@ ReadDirectRegSettings:
                 ' -------------------------------------------------------------------
                 '   Dissect first color and validate
                 ' -------------------------------------------------------------------
-                DetUtil.ParseStr(InStr, strX, ",")          ' Dissect color name
+                DetUtil.ParseStr(WorkStr, strX, ",")        ' Dissect color name
                 strX = DetUtil.TrimQuotes(strX)             ' Chop quotes (if any)
                 ErrMsg = DetUtil.EditColor(strX)            ' Is name a valid color?
                 If ErrMsg <> "" Then                        ' No
@@ -484,7 +483,7 @@ ReadDirectRegSettings:
                 ' -------------------------------------------------------------------
                 '   Dissect color size num and validate
                 ' -------------------------------------------------------------------
-                DetUtil.ParseStr(InStr, strX, ",")          ' Dissect color size num
+                DetUtil.ParseStr(WorkStr, strX, ",")        ' Dissect color size num
                 strX = DetUtil.TrimQuotes(strX)             ' Chop quotes (if any)
                 ErrMsg = DetUtil.CheckDigits(strX)          ' Check all digits
                 If ErrMsg <> "" Then
@@ -496,7 +495,7 @@ ReadDirectRegSettings:
                 ' -------------------------------------------------------------------
                 '   Dissect color size mult and validate
                 ' -------------------------------------------------------------------
-                DetUtil.ParseStr(InStr, strX, ",")
+                DetUtil.ParseStr(WorkStr, strX, ",")
                 strX = DetUtil.TrimQuotes(strX)
                 ' The multiplier is matched in any case and stored normalised: "bytes" in lower
                 ' case, KB to TB in upper case.
@@ -526,7 +525,7 @@ ReadDirectRegSettings:
     '   Called from:  InspectInst, ProdInstRepair
     ' ------------------------------------------------------------------------
     Private Function InspectSetPiePalette(ByVal inPiePalette As String) As String
-        Dim InStr As String                         ' Working string
+        Dim WorkStr As String                       ' Working string
         Dim ErrMsg As String                        ' Error description
         Dim strX As String                          ' Partial color string
         ' Reset so the palette is built only from this string. After an error PiePalette keeps the
@@ -535,11 +534,11 @@ ReadDirectRegSettings:
         ' ------------------------------------------------------------------------
         '   Create all the indiv color brushes
         ' ------------------------------------------------------------------------
-        InStr = inPiePalette                        ' InStr is a work value
-        ' The loop ends only when InStr is empty, so each ParseStr call must shorten it.
-        Do While InStr <> ""                        ' Walk the tokens
+        WorkStr = inPiePalette                      ' WorkStr is a work value
+        ' The loop ends only when WorkStr is empty, so each ParseStr call must shorten it.
+        Do While WorkStr <> ""                      ' Walk the tokens
             Try
-                DetUtil.ParseStr(InStr, strX, ",")  ' Get a color
+                DetUtil.ParseStr(WorkStr, strX, ",")  ' Get a color
                 strX = DetUtil.TrimQuotes(strX)     ' Chop quotes (if any)
                 ErrMsg = DetUtil.EditColor(strX)    ' Check validity of string
                 If ErrMsg <> "" Then                ' Bogus name
@@ -558,7 +557,7 @@ ReadDirectRegSettings:
             End Try
         Loop
         ' --- Set appropriate return value
-        If PiePalette Is Nothing OrElse PiePalette.Length < 10 Then ' Is at least the default
+        If PiePalette Is Nothing OrElse PiePalette.Length < DetUtil.DftPiePalette.Length Then ' Is at least the default
             Return "Too short."
         End If
         Return ""                                   ' All is well
@@ -937,19 +936,19 @@ ReadDirectRegSettings:
     Public Sub GetPiePalette()
         PiePalette = Nothing
         strPiePalette = Nothing
-        Dim InStr As String                             ' Copy of SetPiePalette
+        Dim WorkStr As String                           ' Copy of SetPiePalette
         Dim strTmp() As String                          ' String element itself
         Dim brTmp() As System.Drawing.SolidBrush        ' Corresp brush element
         Dim strColor As String                          ' A color element
         Dim ErrMsg As String                            ' Err mesgs from EditColor
         '   Walk the list of colors 
-        InStr = SetPiePalette
-        If InStr = "" Then                              ' No palette
+        WorkStr = SetPiePalette
+        If WorkStr = "" Then                            ' No palette
             Exit Sub
         End If
         ' Nothing compares as "", so the loop stops once ParseStr has used up the string.
-        Do While InStr > ""
-            DetUtil.ParseStr(InStr, strColor, ",")
+        Do While WorkStr > ""
+            DetUtil.ParseStr(WorkStr, strColor, ",")
             Try
                 strColor = DetUtil.TrimQuotes(strColor)
             Catch Ex As Exception
@@ -1000,7 +999,7 @@ ReadDirectRegSettings:
         Dim AbsName As String                          ' absolute path\name
         Dim LineNo As Int32                            ' count of record #s
         Dim LineVal As String                          ' Single line of text
-        Dim MoneyLoc As Int32                          ' Location of the =
+        Dim EqualLoc As Int32                          ' Location of the =
         Dim SetName As String                          ' Name of setting
         Dim SetValue As String                         ' Value string
         Dim ErrMsg As String                           ' Resulting err message
@@ -1026,19 +1025,19 @@ ReadDirectRegSettings:
             If LineVal = "" Then
                 Continue Do                             ' Allow blank lines
             End If
-            MoneyLoc = InStr(LineVal, "=")              ' Verify value is = delim
+            EqualLoc = InStr(LineVal, "=")              ' Verify value is = delim
             ' The '=' must not be missing, first or last, so RootDir= or =C:\ stops the read.
             ' Lines read before it keep their values and later lines are ignored. The caller gets
             ' no error for this.
-            Select Case MoneyLoc
+            Select Case EqualLoc
                 Case 0, 1, LineVal.Length
                     LineErr = "Line must be in the format Setting=value"
                     Exit Do
                 Case Else
             End Select
             ' --- If reach here, have a good line with value
-            SetName = Mid$(LineVal, 1, MoneyLoc - 1)    ' Set name is to left of =
-            SetValue = Mid$(LineVal, MoneyLoc + 1)      ' Value is to right
+            SetName = Mid$(LineVal, 1, EqualLoc - 1)    ' Set name is to left of =
+            SetValue = Mid$(LineVal, EqualLoc + 1)      ' Value is to right
             SetValue = DetUtil.TrimQuotes(SetValue).Replace(Chr(34) & Chr(34), Chr(34)) ' Remove quote delim, undouble quotes
             SetName = LCase(DetUtil.TrimQuotes(SetName)) ' Also remove from name
             ' --- Now reassign the setfile values to members/sub/properties
