@@ -78,8 +78,8 @@ Public Class DiskDetUtil
     Public Function BldQuotes(ByVal inVal As String, _
                               Optional ByVal ForceAdd As Boolean = True) As String
         Dim RVal As String
-        Dim QuoteYy As String
-        Dim QuoteMM As String
+        Dim Quote As String
+        Dim QuotedPart As String
         Dim DblQuote As Boolean
         Dim CommaFnd As Boolean
         Dim TWork As String
@@ -87,8 +87,7 @@ Public Class DiskDetUtil
         'string, then they are doubled in the outgoing string.
         'If there is a comma in the string and ForceAdd is true, then quotes
         'are added around the entire result string
-        'QuoteYy is local
-        'QuoteMM is local
+        'Quote holds each piece before a quote, then the quote put around the result.
         DblQuote = False
         CommaFnd = False
         TWork = inVal
@@ -97,16 +96,16 @@ Public Class DiskDetUtil
                 Exit Do
             End If
             DblQuote = True
-            Call ParseStr(TWork, QuoteYy, Chr(34))
-            QuoteMM = QuoteMM & QuoteYy & Chr(34) & Chr(34)
+            Call ParseStr(TWork, Quote, Chr(34))
+            QuotedPart = QuotedPart & Quote & Chr(34) & Chr(34)
         Loop
         If InStr(inVal, ",") > 0 Then
             CommaFnd = True
         End If
         If ForceAdd Or DblQuote Or CommaFnd Then
-            QuoteYy = Chr(34)
+            Quote = Chr(34)
         End If
-        RVal = QuoteYy & QuoteMM & TWork & QuoteYy
+        RVal = Quote & QuotedPart & TWork & Quote
         BldQuotes = RVal
     End Function
 
