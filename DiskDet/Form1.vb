@@ -236,7 +236,6 @@ Public Class Form1
         Dim NI, ChildNI As NodeData
         Dim ChildColl As TreeNodeCollection
         Dim I As Integer
-        Dim LabelParent As String
 
         '------------------------ 
         'Don't show a chart if the selected node is being built.
@@ -249,7 +248,6 @@ Public Class Form1
         NI = CType(SelNode.Tag, NodeData)
         If NI.SubTotSize = 0 Then Exit Sub
 
-        LabelParent = SelNode.Text
         SelNode.Expand()  'one must expand the node in order to get its childs
         ChildColl = SelNode.Nodes
         If ChildColl.Count = 0 Then Exit Sub

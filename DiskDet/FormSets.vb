@@ -582,7 +582,6 @@ Public Class FormSets
     ''' either step fails. No discards the working copies. Cancel keeps the dialog open.
     ''' </summary>
     Private Sub FormSets_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim errmsg As String
         Dim ans As DialogResult
 
         'the changes are in the legend were made but not copied into the array.  handle it.

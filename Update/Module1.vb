@@ -337,7 +337,6 @@ ReadDirectRegSettings:
     ' ------------------------------------------------------------------------
     Private Function InspectInst() As Boolean           ' True if all items o.k.
         Dim ErrMsg As String                            ' Error description
-        Dim strDftVal As String                         ' Default value (if invalid)
         Dim AllOK As Boolean = True                     ' Flag is true if all items o.k.
         Dim TLen As Int32                               ' Tested field lenghts
         ' -------------------------------------------------------------------------
